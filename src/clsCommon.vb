@@ -8,7 +8,7 @@ Public Class clsCommon
         ''' the SND_ constants below.
         ''' </summary>
         Public Declare Auto Function PlaySound Lib "winmm.dll" ( _
-                ByVal name As String, _
+                <MarshalAs(UnmanagedType.LPTStr)> ByVal name As String, _
                 ByVal hmod As Short, _
                 ByVal flags As Integer) As Integer
         Public Const SND_SYNC As Integer = &H0
