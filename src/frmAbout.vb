@@ -45,4 +45,11 @@ Public Class frmAbout
 
     End Sub
 
+    Private Sub frmAbout_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+
+        Me.Cursor.Dispose()
+        picClose.Cursor.Dispose()
+
+    End Sub
+
 End Class

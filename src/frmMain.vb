@@ -414,6 +414,7 @@ Partial Public Class frmMain
                     ' TransparencyKey matches the form's BackColor. With the background image
                     ' removed as well, the backdrop becomes see-through.
                     Me.TransparencyKey = System.Drawing.Color.LightSkyBlue
+                    Me.BackgroundImage.Dispose()
                     Me.BackgroundImage = Nothing
                     PBsub(3).Source = "images/question2.gif"
                     Dim a As Integer

@@ -357,6 +357,7 @@ Module modMediaAnim
                 e.Graphics.DrawImage(b, X, Y, b.Width, b.Height)
             End If
             b.Dispose()
+            c.Dispose()
         Catch eX As Exception
             errMsg = eX.ToString & ControlChars.CrLf & ControlChars.CrLf
             If eX.InnerException IsNot Nothing Then
