@@ -273,7 +273,7 @@ Partial Public Class frmMain
     ''' This handles the form's own Paint, not picAnim's. Items are painted in order, and each one
     ''' covers the ones drawn before it.
     ''' </summary>
-    Private Sub picAnim_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
+    Private Sub frmMain_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
         Dim i As Integer
         showFish += 1
         If showFish > fishcycle Then
