@@ -8,7 +8,7 @@ Partial Public Class frmMain
 
     End Sub
 
-#Region "Declararations"
+#Region "Declarations"
 
     ''' <summary>
     ''' Indices 0 to 17 are filled: six shapes, six numbers and six letters.
@@ -21,7 +21,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private CurContent(12) As Integer
     Private iContent As Integer
-    Private maxshowContent As Integer = 12
+    Private maxShowContent As Integer = 12
     ''' <summary>
     ''' This is the tile size used for every hit test on tiles and buttons.
     ''' </summary>
@@ -88,7 +88,7 @@ Partial Public Class frmMain
                 ' UBound(Content) is 18, so this yields 0 to 17, exactly the filled names. The
                 ' retry loop keeps drawing until the value differs from every earlier slot, giving
                 ' 12 distinct items out of 18.
-                DynContent(i) = Math.Floor(UBound(content) * Rnd())
+                DynContent(i) = Math.Floor(UBound(Content) * Rnd())
                 pick = True
                 Dim j As Integer
                 For j = 0 To i - 1
@@ -250,7 +250,7 @@ Partial Public Class frmMain
             For i = 0 To iWinMax - 1
                 prevWin(i) = 0
             Next i
-            prevwin(0) = iWin
+            prevWin(0) = iWin
         End If
         sbInitAnimations()
         sbDrawWin()

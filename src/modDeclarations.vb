@@ -35,7 +35,7 @@ Module modDeclarations
     'Contains all stuff from the class/structs
     Public Spider As AnimCoords, Butterfly As AnimCoords, Fish As AnimCoords, _
             Plane As AnimCoords, Verkade As AnimCoords
-    Public wfish As Integer, showfish As Integer, fishcycle As Integer
+    Public wFish As Integer, showFish As Integer, fishcycle As Integer
     ''' <summary>
     ''' VB array bounds are inclusive: PB(12) has 13 slots (0 to 12) and PBsub(4) has 5 (0 to 4).
     ''' </summary>

@@ -60,7 +60,7 @@ Module modMediaAnim
         Fish.X = Fish.XStart : Fish.Y = Fish.YStart
         Fish.W = 120 : Fish.H = 100
         Fish.Switch = False : Fish.Visible = True
-        wfish = 1 : showfish = 0 : fishcycle = 18
+        wFish = 1 : showFish = 0 : fishcycle = 18
         'Plane
         Plane.XStart = 1224
         Plane.YStart = 45

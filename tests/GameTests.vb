@@ -277,7 +277,7 @@ Public Class GameTests
             Dim fishFrames As New HashSet(Of Integer)
             For n = 1 To 100
                 Pump(20)
-                fishFrames.Add(wfish)
+                fishFrames.Add(wFish)
             Next
             Assert.True(Spider.Y > spiderY AndAlso Butterfly.X > butterflyX AndAlso Plane.X < planeX)
             Assert.True(fishFrames.Count >= 6)
