@@ -7,8 +7,7 @@ Public Class frmAbout
     Private Sub frmAbout_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         If plysnd Then
-            Dim Devnull As String = Nothing
-            SoundMain.PlaySound(Devnull,0,0)
+            SoundMain.PlaySound(Nothing,0,0)
             SoundMain.PlaySoundFile(soundpath & "dorrorix.wav", True)
         End If
 

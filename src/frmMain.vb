@@ -124,8 +124,7 @@ Partial Public Class frmMain
             timInitWin.Start()
             picAnim.Refresh()
             If plysnd Then
-                Dim a As String = Nothing
-                clsCommon.SoundClass.PlaySound(a, 0, 0)
+                clsCommon.SoundClass.PlaySound(Nothing, 0, 0)
                 SoundMain.PlaySoundFile(soundpath & "applause.wav", False)
             End If
             Exit Sub
@@ -179,15 +178,13 @@ Partial Public Class frmMain
         ' only the tile showing the current target.
         If Content(DynContent(iContent)) = Content(DynContent(Index)) Then
             If plysnd Then
-                Dim a As String = Nothing
-                clsCommon.SoundClass.PlaySound(a, 0, 0)
+                clsCommon.SoundClass.PlaySound(Nothing, 0, 0)
                 SoundMain.PlaySoundFile(soundpath & "right.wav", False)
             End If
             PB(Index).Visible = False
             sbDrawMain()
         ElseIf plysnd Then
-            Dim a As String = Nothing
-            clsCommon.SoundClass.PlaySound(a, 0, 0)
+            clsCommon.SoundClass.PlaySound(Nothing, 0, 0)
             SoundMain.PlaySoundFile(soundpath & "wrong.wav", False)
         End If
     End Sub
@@ -214,8 +211,7 @@ Partial Public Class frmMain
         PBWin.Cursor = New Cursor("cursors/shapes_and_colors_face2.cur")
         sbDrawWin()
         If plysnd Then
-            Dim a As String = Nothing
-            clsCommon.SoundClass.PlaySound(a, 0, 0)
+            clsCommon.SoundClass.PlaySound(Nothing, 0, 0)
             SoundMain.PlaySoundFile(soundpath & "looney.wav", False)
         End If
         WAwinBright = True
@@ -372,16 +368,14 @@ Partial Public Class frmMain
                         Case 0
                             If PBsub(0).Visible = True Then
                                 If plysnd = True Then
-                                    Dim a As String = Nothing
-                                    clsCommon.SoundClass.PlaySound(a, 0, 0)
+                                    clsCommon.SoundClass.PlaySound(Nothing, 0, 0)
                                     SoundMain.PlaySoundFile(soundpath & "wrong.wav", False)
                                 End If
                                 Exit Sub
                             End If
                         Case 1 ' End Button
                             If plysnd Then
-                                Dim a As String = Nothing
-                                clsCommon.SoundClass.PlaySound(a, 0, 0)
+                                clsCommon.SoundClass.PlaySound(Nothing, 0, 0)
                                 SoundMain.PlaySoundFile(soundpath & "bye.wav", False)
                             End If
 
@@ -396,8 +390,7 @@ Partial Public Class frmMain
                             Dim frm As New frmAbout
                             frm.ShowDialog()
                             If plysnd Then
-                                Dim a As String = Nothing
-                                clsCommon.SoundClass.PlaySound(a, 0, 0)
+                                clsCommon.SoundClass.PlaySound(Nothing, 0, 0)
                                 SoundMain.PlaySoundFile(soundpath & "click.wav", True)
                             End If
                             Exit Sub
@@ -442,8 +435,7 @@ Partial Public Class frmMain
         picAnim.Cursor = New Cursor("cursors/shapes_and_colors_face2.cur")
 
         If plysnd Then
-            Dim a As String = Nothing
-            clsCommon.SoundClass.PlaySound(a, 0, 0)
+            clsCommon.SoundClass.PlaySound(Nothing, 0, 0)
             SoundMain.PlaySoundFile(soundpath & "click.wav", True)
         End If
 
@@ -482,8 +474,7 @@ Partial Public Class frmMain
                             If playAbout = True Then
                                 ' movemouse play sound
                                 If plysnd Then
-                                    Dim a As String = Nothing
-                                    clsCommon.SoundClass.PlaySound(a, 0, 0)
+                                    clsCommon.SoundClass.PlaySound(Nothing, 0, 0)
                                     SoundMain.PlaySoundFile(soundpath & "doc.wav", False)
                                 End If
                                 playAbout = False

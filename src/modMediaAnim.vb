@@ -75,8 +75,7 @@ Module modMediaAnim
         If plysnd Then
             ' Passing Nothing to PlaySound stops any sound still playing before the new one
             ' starts.
-            Dim Devnull As String = Nothing
-            SoundMain.PlaySound(Devnull,0,0)
+            SoundMain.PlaySound(Nothing,0,0)
             SoundMain.PlaySoundFile(soundpath & "click.wav", True)
         End If
 
@@ -163,8 +162,7 @@ Module modMediaAnim
                     ' paint inside, and spiderSound is cleared once the pointer leaves.
                     If spiderSound = False Then
                         If plysnd Then
-                            Dim Devnull As String = Nothing
-                            SoundMain.PlaySound(Devnull,0,0)
+                            SoundMain.PlaySound(Nothing,0,0)
                             SoundMain.PlaySoundFile(soundpath & "scream.wav", False)
                         End If
                         spiderSound = True
@@ -180,7 +178,7 @@ Module modMediaAnim
                 errMsg &= eX.InnerException.ToString & ControlChars.CrLf & _
                         ControlChars.CrLf
             End If
-            errMsg &= eX.Message.ToString
+            errMsg &= eX.Message
             MsgBox(errMsg)
             End
         End Try
@@ -216,8 +214,7 @@ Module modMediaAnim
                         moveY > Butterfly.Y And moveY < Butterfly.Y + Butterfly.H Then
                     If butterflySound = False Then
                         If plysnd Then
-                            Dim Devnull As String = Nothing
-                            SoundMain.PlaySound(Devnull,0,0)
+                            SoundMain.PlaySound(Nothing,0,0)
                             SoundMain.PlaySoundFile(soundpath & "laugh.wav", False)
                         End If
                         butterflySound = True
@@ -233,7 +230,7 @@ Module modMediaAnim
                 errMsg &= eX.InnerException.ToString & ControlChars.CrLf & _
                         ControlChars.CrLf
             End If
-            errMsg &= eX.Message.ToString
+            errMsg &= eX.Message
             MsgBox(errMsg)
             End
         End Try
@@ -261,8 +258,7 @@ Module modMediaAnim
                         moveY > Fish.Y And moveY < Fish.Y + Fish.H Then
                     If fishSound = False Then
                         If plysnd Then
-                            Dim Devnull As String = Nothing
-                            SoundMain.PlaySound(Devnull,0,0)
+                            SoundMain.PlaySound(Nothing,0,0)
                             SoundMain.PlaySoundFile(soundpath & "laugh.wav", False)
                         End If
                         fishSound = True
@@ -278,7 +274,7 @@ Module modMediaAnim
                 errMsg &= eX.InnerException.ToString & ControlChars.CrLf & _
                         ControlChars.CrLf
             End If
-            errMsg &= eX.Message.ToString
+            errMsg &= eX.Message
             MsgBox(errMsg)
             End
         End Try
@@ -313,8 +309,7 @@ Module modMediaAnim
                         moveY > Plane.Y And moveY < Plane.Y + Plane.H Then
                     If planeSound = False Then
                         If plysnd Then
-                            Dim Devnull As String = Nothing
-                            SoundMain.PlaySound(Devnull,0,0)
+                            SoundMain.PlaySound(Nothing,0,0)
                             SoundMain.PlaySoundFile(soundpath & "plane.wav", True)
                         End If
                         planeSound = True
@@ -330,7 +325,7 @@ Module modMediaAnim
                 errMsg &= eX.InnerException.ToString & ControlChars.CrLf & _
                         ControlChars.CrLf
             End If
-            errMsg &= eX.Message.ToString
+            errMsg &= eX.Message
             MsgBox(errMsg)
             End
         End Try
@@ -364,7 +359,7 @@ Module modMediaAnim
                 errMsg &= eX.InnerException.ToString & ControlChars.CrLf & _
                         ControlChars.CrLf
             End If
-            errMsg &= eX.Message.ToString
+            errMsg &= eX.Message
             MsgBox(errMsg)
             End
         End Try
@@ -388,7 +383,7 @@ Module modMediaAnim
                 errMsg &= eX.InnerException.ToString & ControlChars.CrLf & _
                         ControlChars.CrLf
             End If
-            errMsg &= eX.Message.ToString
+            errMsg &= eX.Message
             MsgBox(errMsg)
             End
         End Try
